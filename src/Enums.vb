@@ -1,0 +1,25 @@
+Imports Norlezo.LorreTix.Client.GatewayApplication.VbCustomWebBrowser
+Imports Microsoft.Win32.SafeHandles
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports mshtml
+Imports Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods
+Imports Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.NativeMethods
+''' <summary>
+''' Each value is one bit, so flags combine with Or. Interfaces in UnsafeNativeMethods use their own
+''' like-named enum, not this one.
+''' </summary>
+Public Enum tagOLECONTF As Integer
+    OLECONTF_EMBEDDINGS = 1
+    OLECONTF_LINKS = 2
+    OLECONTF_OTHERS = 4
+    OLECONTF_ONLYUSER = 8
+    OLECONTF_ONLYIFRUNNING = 16
+End Enum
+''' <summary>
+''' Values count up from 0, so Warning is 1 and Error is 2.
+''' </summary>
+Public Enum LogType
+    Informational = 0
+    Warning
+    [Error]
+End Enum
