@@ -145,6 +145,18 @@ Partial Public Class ExternalReferenceClass
 		End Try
 	End Sub
 	Private Delegate Sub RealTimeAlertsDelegate(ByVal Norlezo_Workflow_DataContracts_LorreTixEventResponse As String)
+	''' <summary>
+	''' Callback of BeginProcessRealTimeAlert, on a thread-pool thread: the result goes to the page on the
+	''' window's thread.
+	''' </summary>
+	Private Sub End_ProcessRealTimeAlert(ByVal ar As IAsyncResult)
+		Try
+			Dim sResult As String = m_WS_RealTimeAlerts_Proxy.EndProcessRealTimeAlert(ar)
+			MainForm.Invoke(New RealTimeAlertsDelegate(AddressOf MainForm.RealTimeAlert_ProgramResults), sResult)
+		Catch ex As Exception
+			Logger.Write(LogType.Error, "SOLTEVIA Failed in ExternalReferenceClass.End_ProcessRealTimeAlert: " & ex.ToString)
+		End Try
+	End Sub
 	Public Sub ShowMessage(ByVal text As String)
 		MessageBox.Show(text)
 

@@ -46,11 +46,29 @@ Public Class FormWBMain
     Public Sub New()
 
         InitializeComponent()
+        NotifyIcon1 = New System.Windows.Forms.NotifyIcon(Me.components)
+        NotifyIcon1.Icon = My.Resources.NotifyIcon
         ' Starts with the status indicator behind the browser. Notification is not set yet, so the
         ' StopPolling failure inside is only logged.
         UnityStopped()
         KeyPreview = True
         AddHandler NorlezoBrowserControl1.DocumentCompleted, AddressOf NorlezoBrowserControl1_DocumentCompleted
+    End Sub
+    ''' <summary>
+    ''' The first loaded page starts the alerts (Notification) and the inactivity check; later pages do
+    ''' nothing here.
+    ''' </summary>
+    Private Sub NorlezoBrowserControl1_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs)
+        Try
+            If bAccessTimeoutIsActive Then Exit Sub
+            bAccessTimeoutIsActive = True
+            Notification = New Notification(Me)
+            tsLastAccess = DateTime.Now
+            AccessTimeout = My.Settings.AccessTimeout
+            ThreadPool.QueueUserWorkItem(AddressOf ActivityTimeoutCheck)
+        Catch ex As Exception
+            Logger.Write(LogType.Error, "DocumentCompleted: " + ex.ToString)
+        End Try
     End Sub
     ''' <summary>
     ''' Focuses the page so keyboard input goes to the document after activation.
@@ -245,7 +263,7 @@ Public Class FormWBMain
     ''' Each new browser window opens in its own modeless form. Show comes first so that form's
     ''' browser exists before its Application object is handed back through ppDisp.
     ''' </summary>
-    Private Sub NorlezoBrowserControl1_GMTNewWindow(ByRef ppDisp As Object, ByRef Cancel As Boolean, URL As String) Handles NorlezoBrowserControl1.GMTNewWindow
+    Private Sub NorlezoBrowserControl1_GMTNewWindow(ByRef ppDisp As Object, ByRef Cancel As Boolean, URL As String) Handles NorlezoBrowserControl1.DORBENONewWindow
         Try
 
 

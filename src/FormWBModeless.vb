@@ -143,7 +143,7 @@ Public Class FormWBModeless
 
     End Sub
 
-    Private Sub NorlezoBrowserControl1_GMTNewWindow(ByRef ppDisp As Object, ByRef Cancel As Boolean, ByVal URL As String) Handles NorlezoBrowserControl1.GMTNewWindow
+    Private Sub NorlezoBrowserControl1_GMTNewWindow(ByRef ppDisp As Object, ByRef Cancel As Boolean, ByVal URL As String) Handles NorlezoBrowserControl1.DORBENONewWindow
         Try
             Dim frmChild As New FormWBModeless
             frmChild.MainForm = MainForm

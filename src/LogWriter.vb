@@ -7,6 +7,31 @@ Imports Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNat
 Imports Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.NativeMethods
 Imports System.ComponentModel
 ''' <summary>
+''' Appends each line, with its time and LogType, to the day's log c:\LanviRen\MM-dd-yyyy.log (the file the
+''' Errors dialog reads) and hands it to the log window. Timer and thread-pool threads call it too, so the
+''' file is written under a lock.
+''' </summary>
+Public NotInheritable Class Logger
+    Private Const LOG_FOLDER As String = "c:\LanviRen\"
+    Private Shared ReadOnly m_Lock As New Object
+    Public Shared Event LineWritten(ByVal sLine As String)
+
+    Public Shared Sub Write(ByVal eType As LogType, ByVal sText As String)
+        Dim sLine As String = DateTime.Now.ToString("HH:mm:ss.fff") & " " & eType.ToString & ": " & sText
+        Try
+            ' The folder is taken from the full path so that Mono's backslash mapping (MONO_IOMAP) applies.
+            Dim sFile As String = IO.Path.GetFullPath(LOG_FOLDER & DateTime.Now.ToString("MM-dd-yyyy") & ".log")
+            SyncLock m_Lock
+                IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sFile))
+                IO.File.AppendAllText(sFile, sLine & vbCrLf)
+            End SyncLock
+        Catch ex As Exception
+            ' A log that cannot be written must not fail the caller, which is often a Catch block.
+        End Try
+        RaiseEvent LineWritten(sLine)
+    End Sub
+End Class
+''' <summary>
 ''' This handler runs when the asynchronous KillSession call completes. Check e.Error and
 ''' e.Cancelled before acting on the outcome.
 ''' </summary>

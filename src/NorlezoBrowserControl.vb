@@ -186,6 +186,51 @@ Public Class NorlezoBrowserControl
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The counterpart of DetachInterfaces: keeps the browser object the ActiveX host hands over and
+    ''' attaches the handlers to its events.
+    ''' </summary>
+    Protected Overrides Sub AttachInterfaces(ByVal nativeActiveXObject As Object)
+        Try
+            Me.axIWebBrowser = CType(nativeActiveXObject, SHDocVw.WebBrowser)
+            AddHandler axIWebBrowser.BeforeNavigate2, AddressOf BeforeNavigate
+            AddHandler axIWebBrowser.NavigateError, AddressOf NavigateError
+            AddHandler axIWebBrowser.DocumentComplete, AddressOf DocumentComplete
+            AddHandler axIWebBrowser.WindowClosing, AddressOf WindowClosing
+            AddHandler axIWebBrowser.NewWindow2, AddressOf NewWindow2
+            AddHandler axIWebBrowser.NewWindow3, AddressOf NewWindow3
+            AddHandler axIWebBrowser.ClientToHostWindow, AddressOf ClientToHostWindowRaise
+            MyBase.AttachInterfaces(nativeActiveXObject)
+        Catch ex As Exception
+            Logger.Write(LogType.Error, "AttachInterfaces: " & ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Completes the navigation that BeforeNavigate began for this URL, under its frame key. When the top
+    ''' document is in, this control becomes its UI handler (once) and its window's errors go to
+    ''' WinOnError.
+    ''' </summary>
+    Private Sub DocumentComplete(ByVal pDisp As Object, ByRef URL As Object)
+        Try
+            For Each nd As NavDetail In m_htCurrentFrameNavs.Values
+                If nd.URL = URL Then
+                    BlockChange(enumBlockChange.Complete, URL, nd.Frame)
+                    Exit For
+                End If
+            Next
+            If pDisp Is axIWebBrowser Then
+                If bNotAttachedCustomeDocHandler Then
+                    CType(axIWebBrowser.Document, ICustomDoc).SetUIHandler(Me)
+                    bNotAttachedCustomeDocHandler = False
+                End If
+                AddHandler Me.Document.Window.Error, AddressOf WinOnError
+            End If
+        Catch ex As Exception
+            Logger.Write(LogType.Error, "DocumentComplete: " & ex.ToString)
+        End Try
+    End Sub
+
     'REMOVE THE UNESSACARY MSG BOX WHEN CLOSING IE6
     Public Function QuitWBControl() As Boolean
         Dim bReturn As Boolean = True
@@ -260,8 +305,8 @@ Public Class NorlezoBrowserControl
     End Sub
 
     Public Sub WinOnError(ByVal sender As Object, ByVal e As System.Windows.Forms.HtmlElementErrorEventArgs)
-
-
+        WriteError(e.Description, e.Url.ToString, e.LineNumber)
+        e.Handled = True
     End Sub
     ''' <summary>
     ''' Walks the frame tree until it finds a window whose href contains url, then marks that

@@ -22,4 +22,10 @@ Namespace ExtendedWebBrowser2.NativeMethods
         OLECMDEXECOPT_PROMPTUSER = &H1
         OLECMDEXECOPT_SHOWHELP = &H3
     End Enum
+    Public Enum OLECMDID
+        OLECMDID_FIND = &H20
+        OLECMDID_ONUNLOAD = &H25
+        OLECMDID_PRINT = &H6
+        OLECMDID_PRINTPREVIEW = &H7
+    End Enum
 End Namespace
