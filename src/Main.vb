@@ -10,10 +10,16 @@ Public Module Main
     Public MainCommandLineArgs As New CommandLineArgs
 
     Public Sub Main(ByVal args As String())
-        ' Every handler in the program logs and goes on; exceptions that reach the message loop do too.
-        AddHandler Application.ThreadException, Sub(sender As Object, e As ThreadExceptionEventArgs) Logger.Write(LogType.Error, "Unhandled: " & e.Exception.ToString)
+        AddHandler Application.ThreadException, AddressOf LogThreadException
         Application.EnableVisualStyles()
         Application.Run(CreateMainForm(args))
+    End Sub
+
+    ''' <summary>
+    ''' Every handler in the program logs and goes on; exceptions that reach the message loop do too.
+    ''' </summary>
+    Public Sub LogThreadException(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
+        Logger.Write(LogType.Error, "Unhandled: " & e.Exception.ToString)
     End Sub
 
     ''' <summary>
