@@ -113,6 +113,25 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub WindowExternal_TheFirstDocumentGetsTheControlAsUIHandlerWhichHandsOverExternalRef()
+        Dim f As FormWBMain = LoadedMainForm()
+        Dim sUrl As String = ServerUrl() & "/primepractice/default.aspx"
+        Dim doc As New CustomDoc
+        Browser(f).Document = doc
+        Browser(f).RaiseDocumentComplete(sUrl)
+        Dim external As Object = Nothing
+        doc.Handler.GetExternal(external)
+        Assert.Same(f.NorlezoBrowserControl1.ExternalRef, external)
+        Assert.Same(f, CType(external, ExternalReferenceClass).MainForm)
+
+        Dim nextDoc As New CustomDoc
+        Browser(f).Document = nextDoc
+        Browser(f).RaiseDocumentComplete(sUrl)
+        Assert.Null(nextDoc.Handler)
+        Discard(f)
+    End Sub
+
+    <Fact>
     Public Sub InputShield_RisesWithANavigationAndFallsWhenItsPageIsIn()
         Dim f As FormWBMain = LoadedMainForm()
         Dim shield As New List(Of Boolean)
@@ -180,4 +199,13 @@ Public Class JobTests
         Assert.All(boxes, Sub(t) Assert.True(t.ReadOnly))
         f.Dispose()
     End Sub
+
+    Private Class CustomDoc
+        Implements MsHtmHstInterop.ICustomDoc
+        Public Handler As MsHtmHstInterop.IDocHostUIHandler
+
+        Public Sub SetUIHandler(ByVal pUIHandler As MsHtmHstInterop.IDocHostUIHandler) Implements MsHtmHstInterop.ICustomDoc.SetUIHandler
+            Handler = pUIHandler
+        End Sub
+    End Class
 End Class

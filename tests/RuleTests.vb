@@ -70,6 +70,18 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub TranslateAccelerator_HandlesEveryKeyBehindTheShieldAndLeavesOthersToTheBrowser()
+        Dim f As FormWBMain = LoadedMainForm()
+        Dim host As MsHtmHstInterop.IDocHostUIHandler = f.NorlezoBrowserControl1
+        Dim msg As New MsHtmHstInterop.tagMSG With {.message = 256, .wParam = 65}
+        Dim answer As Func(Of Integer) = Function() Assert.Throws(Of Runtime.InteropServices.COMException)(Sub() host.TranslateAccelerator(msg, Guid.Empty, 0)).ErrorCode
+        Assert.Equal(1, answer())
+        Browser(f).RaiseBeforeNavigate2(ServerUrl() & "/primepractice/default.aspx", Nothing)
+        Assert.Equal(0, answer())
+        Discard(f)
+    End Sub
+
+    <Fact>
     Public Sub WebServiceHelper_ThrowsSoapFaultsAndHttpErrors()
         Dim sWorkflow As String = ServerUrl() & "/PrimePractice/WorkFlow/WS_Workflow.asmx"
         Dim ex As SoapException = Assert.Throws(Of SoapException)(Function() New WebServiceHelper(sWorkflow, "NoSuchEvent").CallWebService())
