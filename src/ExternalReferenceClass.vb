@@ -11,7 +11,7 @@ Imports SHDocVw
 <ComClass(ExternalReferenceClass.ClassId, ExternalReferenceClass.InterfaceId, ExternalReferenceClass.EventsId)>  _
 Partial Public Class ExternalReferenceClass
 	Const m_WS_WorkFlow As String = "/PrimePractice/WorkFlow/WS_Workflow.asmx"
-	Const m_WS_RealTimeAlerts As String = "/PrimePractice/WorkFlow/WS_RealtimeAlerts.asmx"
+	Friend Const m_WS_RealTimeAlerts As String = "/PrimePractice/WorkFlow/WS_RealtimeAlerts.asmx"
 	Private m_WS_RealTimeAlerts_Proxy As New WS_RealtimeAlerts
 #Region "COM GUIDs"
 	' These  GUIDs provide the COM identity for this class 

@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class LogDialog
     Inherits System.Windows.Forms.Form
-    Friend WithEvents LogBox As System.Windows.Forms.TextBox
+    Friend LogBox As System.Windows.Forms.TextBox
 
     Public Sub New()
         LogBox = New System.Windows.Forms.TextBox

@@ -17,10 +17,11 @@ Public NotInheritable Class Logger
     Public Shared Event LineWritten(ByVal sLine As String)
 
     Public Shared Sub Write(ByVal eType As LogType, ByVal sText As String)
-        Dim sLine As String = DateTime.Now.ToString("HH:mm:ss.fff") & " " & eType.ToString & ": " & sText
+        Dim dNow As DateTime = DateTime.Now
+        Dim sLine As String = dNow.ToString("HH:mm:ss.fff") & " " & eType.ToString & ": " & sText
         Try
             ' The folder is taken from the full path so that Mono's backslash mapping (MONO_IOMAP) applies.
-            Dim sFile As String = IO.Path.GetFullPath(LOG_FOLDER & DateTime.Now.ToString("MM-dd-yyyy") & ".log")
+            Dim sFile As String = IO.Path.GetFullPath(LOG_FOLDER & dNow.ToString("MM-dd-yyyy") & ".log")
             SyncLock m_Lock
                 IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sFile))
                 IO.File.AppendAllText(sFile, sLine & vbCrLf)

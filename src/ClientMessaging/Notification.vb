@@ -6,7 +6,6 @@ Namespace ClientMessaging
     ''' </summary>
     Public Class Notification
         Const m_WS_ClientPolling As String = "/PrimePractice/WorkFlow/WS_ClientPolling.asmx"
-        Const m_WS_RealTimeAlerts As String = "/PrimePractice/WorkFlow/WS_RealtimeAlerts.asmx"
         Const POLL_INTERVAL As Integer = 30000
         Private MainForm As FormWBMain
         Private WithEvents m_WS_ClientPolling_Proxy As New WSClientPolling.WS_ClientPolling
@@ -17,7 +16,7 @@ Namespace ClientMessaging
             m_WS_ClientPolling_Proxy.Url = MainForm.sServerName & m_WS_ClientPolling
             Try
                 Dim proxy As New WS_RealtimeAlerts
-                proxy.Url = MainForm.sServerName & m_WS_RealTimeAlerts
+                proxy.Url = MainForm.sServerName & ExternalReferenceClass.m_WS_RealTimeAlerts
                 MainForm.EnabledRealTimeAlerts = proxy.GetEnabledRealTimeAlerts()
             Catch ex As Exception
                 Logger.Write(LogType.Error, "GetEnabledRealTimeAlerts: " & ex.ToString)
