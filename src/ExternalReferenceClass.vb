@@ -109,8 +109,9 @@ Partial Public Class ExternalReferenceClass
 				End If
 
 			Catch ex As Exception
-				' A failure here is logged, and execution continues to the return below.
+				' A failure here is logged, and its text goes back to the page like the errors below.
 				Logger.Write(LogType.Error, "SOLTEVIA Failed in ExternalReferenceClass.RaiseLorreTixEvent, parameter list is incorrect: " & ex.ToString)
+				Return ex.ToString
 			End Try
 			Return ph.CallWebService.OuterXml
 		Catch ex As Exception

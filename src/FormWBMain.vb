@@ -447,15 +447,17 @@ Public Class FormWBMain
         If bActivityTimeoutCalled Then
             ' Loads the automatic-logout page first. The 4-second pause gives it time before the
             ' session is killed.
-            NorlezoBrowserControl1.Navigate(Me.sServerName & AUDITLOG_PATH)
+            InvokeIfNecessary(Sub() NorlezoBrowserControl1.Navigate(Me.sServerName & AUDITLOG_PATH))
             Threading.Thread.Sleep(4000)
 
             Me.Notification.KillSession()
             ' Starts a new instance with the server name and "inactivelogout", then removes the
             ' tray icon so no stale icon is left behind. End terminates this process.
             System.Diagnostics.Process.Start(Application.ExecutablePath, sServerName & " inactivelogout")
-            Me.NotifyIcon1.Visible = False
-            Me.NotifyIcon1.Dispose()
+            InvokeIfNecessary(Sub()
+                                  Me.NotifyIcon1.Visible = False
+                                  Me.NotifyIcon1.Dispose()
+                              End Sub)
             Threading.Thread.Sleep(4000)
             End
         End If
@@ -532,7 +534,7 @@ Public Class FormWBMain
         AddHandler UnityStatusIndicator.DoubleClick, sender
 
         ' Exited is raised only if EnableRaisingEvents is set on proc, and then on a worker
-        ' thread. Without it the click handlers stay attached.
+        ' thread unless proc has a SynchronizingObject. Without it the click handlers stay attached.
         AddHandler gblProc.Exited,
             Sub()
                 RemoveHandler UnityStatusIndicator.Click, sender
@@ -576,10 +578,14 @@ Public Class FormWBMain
     End Sub
     Private Sub TakeScreenShotToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TakeScreenShotToolStripMenuItem.Click
 
-        Dim bit As New Bitmap(Me.Size.Width, Me.Size.Height, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
-        Dim g As Graphics = Drawing.Graphics.FromImage(bit)
-        g.CopyFromScreen(Me.Location.X, Me.Location.Y, 0, 0, Me.Size, CopyPixelOperation.SourceCopy)
-        bit.Save("c:\tggg.bmp")
+        Try
+            Using bit As New Bitmap(Me.Size.Width, Me.Size.Height, System.Drawing.Imaging.PixelFormat.Format32bppRgb), g As Graphics = Drawing.Graphics.FromImage(bit)
+                g.CopyFromScreen(Me.Location.X, Me.Location.Y, 0, 0, Me.Size, CopyPixelOperation.SourceCopy)
+                bit.Save("c:\tggg.bmp")
+            End Using
+        Catch ex As Exception
+            Logger.Write(LogType.Error, "TakeScreenShot: " + ex.ToString)
+        End Try
 
     End Sub
 
@@ -605,7 +611,7 @@ Public Class FormWBMain
             stmData = New MemoryStream
 
             ' Serialize the data into the memory stream.
-            oSer.Serialize(stmData, Me)
+            oSer.Serialize(stmData, oObject)
 
             ' Serializing leaves the position at the end, so the stream is rewound before reading.
             stmData.Seek(0, SeekOrigin.Begin)

@@ -41,7 +41,8 @@ Public Class FormWBModeless
 
                     Dim pr As Process = Process.Start(IO.Path.Combine(sLaunchDir, "browser\chrome.exe"), "--app=" & sNavUrl)
                     ' Exited is only raised when this is enabled, and that handler restores the
-                    ' Refresh menu.
+                    ' Refresh menu on the main window's thread.
+                    pr.SynchronizingObject = MainForm
                     pr.EnableRaisingEvents = True
                     MainForm.FocusOn(pr)
                     With MainForm

@@ -16,11 +16,11 @@ Imports System.Runtime.InteropServices
     ''' </summary>
     <MarshalAs(UnmanagedType.U4)> Public dwSizeLow As Integer
     <MarshalAs(UnmanagedType.U4)> Public dwSizeHigh As Integer
-    <MarshalAs(UnmanagedType.I8)> Public LastModifiedTime As Object
-    <MarshalAs(UnmanagedType.I8)> Public ExpireTime As Object
-    <MarshalAs(UnmanagedType.I8)> Public LastAccessTime As Object
-    <MarshalAs(UnmanagedType.I8)> Public LastSyncTime As Object
-    <MarshalAs(UnmanagedType.SafeArray)> Public lpHeaderInfo As IntPtr
+    Public LastModifiedTime As ComTypes.FILETIME
+    Public ExpireTime As ComTypes.FILETIME
+    Public LastAccessTime As ComTypes.FILETIME
+    Public LastSyncTime As ComTypes.FILETIME
+    Public lpHeaderInfo As IntPtr
     <MarshalAs(UnmanagedType.U4)> Public dwHeaderInfoSize As Integer
     <MarshalAs(UnmanagedType.LPTStr)> Public lpszFileExtension As String
     <MarshalAs(UnmanagedType.U4)> Public dwReserved As Integer

@@ -547,9 +547,9 @@ Public Class NorlezoBrowserControl
 
                 End Select
                 Logger.Write(LogType.Informational, "BC: IsBlockEnabled: " & IsBlockEnabled.ToString)
-                ' When IsBlockEnabled is False this block runs only while something is tracked, so
-                ' the count-zero branch that lowers the shield is reached only when it is True.
-                If IsBlockEnabled = True Or m_htCurrentFrameNavs.Count <> 0 Then
+                ' When IsBlockEnabled is False only the count-zero branch runs, so the shield is
+                ' lowered but never raised.
+                If IsBlockEnabled = True Or m_htCurrentFrameNavs.Count = 0 Then
                     Logger.Write(LogType.Informational, "BC: HT Count: " & m_htCurrentFrameNavs.Count.ToString)
                     If m_htCurrentFrameNavs.Count = 1 Then
                         'show timer if nav change count

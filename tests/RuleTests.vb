@@ -1,3 +1,4 @@
+Imports System.Runtime.InteropServices
 Imports System.Web.Services.Protocols
 
 ''' <summary>The rules, branches and error paths the jobs rest on, related cases grouped.</summary>
@@ -11,6 +12,9 @@ Public Class RuleTests
         PageLoaded(f)
         Assert.Equal("Events Not Enabled", ext.RaiseLorreTixEvent(New Object() {"ClaimSubmitted", "9"}))
         Assert.Contains("Missing parameter VisitType", ext.RaiseLorreTixEvent(New Object() {"PatientCheckIn", "12"}))
+        Dim n As Integer = CallCount()
+        Assert.Contains("IndexOutOfRange", ext.RaiseLorreTixEvent(New Object() {"PatientCheckIn", "12", "A", "extra"}))
+        Assert.DoesNotContain(CallsSince(n), Function(c) c.StartsWith("RaiseEvent"))
         Discard(f)
     End Sub
 
@@ -50,7 +54,7 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub Shield_FallsAtTheTimeoutAndStaysWhenBlockingIsOff()
+    Public Sub Shield_FallsAtTheTimeoutAndNeverRisesWhenBlockingIsOff()
         Dim f As FormWBMain = LoadedMainForm()
         Dim ctl As NorlezoBrowserControl = f.NorlezoBrowserControl1
         Dim shield As New List(Of Boolean)
@@ -64,8 +68,9 @@ Public Class RuleTests
         shield.Clear()
         ctl.IsBlockEnabled = False
         Browser(f).RaiseBeforeNavigate2(ServerUrl() & "/primepractice/a.aspx", "a")
+        Assert.True(ctl.CanAcceptKeyboardInput)
         Browser(f).RaiseDocumentComplete(ServerUrl() & "/primepractice/a.aspx")
-        Assert.Equal({True}, shield)
+        Assert.Equal({False}, shield)
         Discard(f)
     End Sub
 
@@ -106,5 +111,20 @@ Public Class RuleTests
         f.CloseAllChildForms()
         Assert.True(help.IsDisposed AndAlso mobile.IsDisposed)
         Discard(f)
+    End Sub
+
+    <Fact>
+    Public Sub CacheEntryRecord_MarshalsInTheNativeLayout()
+        Dim t As Type = GetType(INTERNET_CACHE_ENTRY_INFO)
+        Assert.Equal(If(IntPtr.Size = 8, 44, 32), Marshal.OffsetOf(t, "LastModifiedTime").ToInt32())
+        Dim p As IntPtr = Marshal.AllocHGlobal(Marshal.SizeOf(t))
+        Try
+            Marshal.StructureToPtr(New INTERNET_CACHE_ENTRY_INFO With {.dwSizeHigh = 1, .lpHeaderInfo = New IntPtr(&H1234)}, p, False)
+            Dim entry As INTERNET_CACHE_ENTRY_INFO = CType(Marshal.PtrToStructure(p, t), INTERNET_CACHE_ENTRY_INFO)
+            Assert.Equal(New IntPtr(&H1234), entry.lpHeaderInfo)
+            Assert.Equal(1, entry.dwSizeHigh)
+        Finally
+            Marshal.FreeHGlobal(p)
+        End Try
     End Sub
 End Class
