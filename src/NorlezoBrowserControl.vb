@@ -57,7 +57,7 @@ Public Class NorlezoBrowserControl
     ''' </summary>
     Public BlockTimeout As Integer = 5000
 
-    Private bNotAttachedCustomeDocHandler As Boolean = True
+    Private bNotAttachedCustomDocHandler As Boolean = True
 
     Public Sub New()
         MyBase.New()
@@ -75,7 +75,7 @@ Public Class NorlezoBrowserControl
 
             Me.IsWebBrowserContextMenuEnabled = True
         Catch ex As Exception
-            Logger.Write(LogType.Error, "" & ex.ToString)
+            Logger.Write(LogType.Error, ex.ToString)
         End Try
     End Sub
 
@@ -109,7 +109,7 @@ Public Class NorlezoBrowserControl
     Public Sub ResetStatus(ByVal state As Object)
         Try
             If Me.InvokeRequired Then
-                Me.Invoke(New ResetShieldConterDelelgate(AddressOf ResetShieldCounter))
+                Me.Invoke(New ResetShieldCounterDelegate(AddressOf ResetShieldCounter))
             Else
                 ResetShieldCounter()
             End If
@@ -120,11 +120,9 @@ Public Class NorlezoBrowserControl
 
     Public Sub ResetShieldCounter()
         Try
-            If True = True Then
-                ' A Reset clears every tracked frame regardless of URL or frame, so the "None"
-                ' argument is ignored.
-                BlockChange(enumBlockChange.Reset, "TimeOut Called", "None")
-            End If
+            ' A Reset clears every tracked frame regardless of URL or frame, so the "None"
+            ' argument is ignored.
+            BlockChange(enumBlockChange.Reset, "TimeOut Called", "None")
         Catch ex As Exception
             Logger.Write(LogType.Error, "ResetShieldCounter: " & ex.ToString)
         End Try
@@ -153,8 +151,7 @@ Public Class NorlezoBrowserControl
 
     Private Function IsPolling(ByVal u As Uri) As Boolean
         ' Matches anywhere in the URL text, including the path or fragment.
-        Dim bPolling As Boolean = u.ToString().Contains("transport=polling")
-        Return bPolling
+        Return u.ToString().Contains("transport=polling")
     End Function
 
     Private Sub ClientToHostWindowRaise(ByRef Cx As Integer, ByRef Cy As Integer)
@@ -220,9 +217,9 @@ Public Class NorlezoBrowserControl
                 End If
             Next
             If pDisp Is axIWebBrowser Then
-                If bNotAttachedCustomeDocHandler Then
+                If bNotAttachedCustomDocHandler Then
                     CType(axIWebBrowser.Document, ICustomDoc).SetUIHandler(Me)
-                    bNotAttachedCustomeDocHandler = False
+                    bNotAttachedCustomDocHandler = False
                 End If
                 AddHandler Me.Document.Window.Error, AddressOf WinOnError
             End If
@@ -332,7 +329,6 @@ Public Class NorlezoBrowserControl
     Public Sub WriteError(ByVal Description As String, ByVal URL As String, ByVal line As Integer)
 
         Try
-            Dim v As HtmlWindow = Me.Document.Window()
             Dim HTML As mshtml.HTMLDocument = axIWebBrowser.Document.parentWindow.document
             KillEvent(HTML.parentWindow, URL)
             Dim path As String = "c:\DORBENOUpLoad\"
@@ -447,8 +443,8 @@ Public Class NorlezoBrowserControl
                 Throw New System.Runtime.InteropServices.COMException("", 0)  ' S_OK              0x00000000  
             End If
             Dim kb As New Microsoft.VisualBasic.Devices.Keyboard()
-            ' 256 is WM_KEYDOWN and 78 is the N key, so Ctrl+N is swallowed.
-            If kb.CtrlKeyDown = True AndAlso lpmsg.message = 256 AndAlso (lpmsg.wParam And &HFF) = 78 Then
+            ' 256 is WM_KEYDOWN, so Ctrl+N is swallowed.
+            If kb.CtrlKeyDown = True AndAlso lpmsg.message = 256 AndAlso (lpmsg.wParam And &HFF) = Keys.N Then
                 Logger.Write(LogType.Informational, "TA: CTRL KD and N")
                 Throw New System.Runtime.InteropServices.COMException("", 0)  ' S_OK              0x00000000  
             End If
@@ -626,7 +622,7 @@ Public Class NorlezoBrowserControl
 #Region "Variables"
     Private m_htCurrentFrameNavs As Hashtable
     Private m_timeout As Threading.Timer
-    Private Delegate Sub ResetShieldConterDelelgate()
+    Private Delegate Sub ResetShieldCounterDelegate()
 
     Public Enum enumBlockChange
         Begin
