@@ -25,11 +25,9 @@ Partial Public Class ExternalReferenceClass
     Friend WBC As NorlezoBrowserControl
 
     Public Function GetActiveAlerts() As String
-		Dim ReturnValue As String = ""
 		Try
 			If MainForm.EnabledRealTimeAlerts IsNot Nothing Then
-				Dim sSerializedEnabledRealTimeAlerts As String = m_WS_RealTimeAlerts_Proxy.Serialize(MainForm.EnabledRealTimeAlerts, MainForm.EnabledRealTimeAlerts.GetType())
-				Return sSerializedEnabledRealTimeAlerts
+				Return m_WS_RealTimeAlerts_Proxy.Serialize(MainForm.EnabledRealTimeAlerts, MainForm.EnabledRealTimeAlerts.GetType())
 			Else
 				' When no alerts are loaded, this returns the literal text "Nothing", not an empty
 				' string.
@@ -85,8 +83,7 @@ Partial Public Class ExternalReferenceClass
                     sParameterValue = CStr(params(i))
                     ph.Parameters.AddParameter(sParameterName, sParameterValue)
                 Next
-				Dim sEventRaised As String = ""
-				sEventRaised = ph.CallWebService().OuterXml
+				Dim sEventRaised As String = ph.CallWebService().OuterXml
 				doc.LoadXml(sEventRaised)
 				If Not doc Is Nothing Then
 					Dim nsmgr As XmlNamespaceManager = New XmlNamespaceManager(doc.NameTable)
@@ -139,7 +136,7 @@ Partial Public Class ExternalReferenceClass
 				Dim oResponse As XmlElement = docResponse.DocumentElement
 				' Each response is sent without waiting, and the element is passed as the callback
 				' state.
-				Dim asyncResult As IAsyncResult = m_WS_RealTimeAlerts_Proxy.BeginProcessRealTimeAlert(oResponse, New AsyncCallback(AddressOf Me.End_ProcessRealTimeAlert), oResponse)
+				m_WS_RealTimeAlerts_Proxy.BeginProcessRealTimeAlert(oResponse, New AsyncCallback(AddressOf Me.End_ProcessRealTimeAlert), oResponse)
 			Next
 		Catch ex As Exception
 			Logger.Write(LogType.Error, "SOLTEVIA Failed in ExternalReferenceClass.ProcessRealTimeAlerts: " & ex.ToString)
@@ -175,9 +172,7 @@ Partial Public Class ExternalReferenceClass
 		Try
 			' This is skipped when the browser has no ActiveX instance, and errors are ignored.
 			If WBC IsNot Nothing AndAlso WBC.ActiveXInstance IsNot Nothing Then
-				Const OLECMDID_PRINTPREVIEW As OLECMDID = OLECMDID.OLECMDID_PRINTPREVIEW
-				Const OLECMDEXECOPT_DODEFAULT As OLECMDEXECOPT = OLECMDEXECOPT.OLECMDEXECOPT_DODEFAULT
-				WBC.ActiveXInstance.ExecWB(OLECMDID_PRINTPREVIEW, OLECMDEXECOPT_DODEFAULT)
+				WBC.ActiveXInstance.ExecWB(OLECMDID.OLECMDID_PRINTPREVIEW, OLECMDEXECOPT.OLECMDEXECOPT_DODEFAULT)
 			End If
 		Catch ex As Exception
 
@@ -199,33 +194,33 @@ Partial Public Class ExternalReferenceClass
 	''' frames.
 	''' </summary>
 	Private Function GetFrameDocumentByName(ByVal sFrame As String, ByVal pdisp As Object) As mshtml.HTMLDocument
-		Dim doc2 As Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.IWebBrowser2
+		Dim browser As Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.IWebBrowser2
 		Dim cont As Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.IOleContainer
-		Dim ienul As mshtml.IEnumUnknown
+		Dim ienum As mshtml.IEnumUnknown
 		Dim unk As Object, nFetched As UInt32
 
-		doc2 = DirectCast(pdisp, Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.IWebBrowser2)
-		ienul = Nothing
-		cont = DirectCast(doc2.Document, Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.IOleContainer)
-		cont.EnumObjects(Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.tagOLECONTF.OLECONTF_EMBEDDINGS, ienul)
+		browser = DirectCast(pdisp, Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.IWebBrowser2)
+		ienum = Nothing
+		cont = DirectCast(browser.Document, Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.IOleContainer)
+		cont.EnumObjects(Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.tagOLECONTF.OLECONTF_EMBEDDINGS, ienum)
 		unk = Nothing
 		' Objects are fetched one at a time, and the loop ends when none is returned.
-		ienul.RemoteNext(1, unk, nFetched)
+		ienum.RemoteNext(1, unk, nFetched)
 		While unk IsNot Nothing
 			Try
-                doc2 = DirectCast(unk, Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.IWebBrowser2)
+                browser = DirectCast(unk, Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods.IWebBrowser2)
 
-                If doc2.Document.parentWindow.name = sFrame Then
-                    Return DirectCast(doc2.Document, mshtml.HTMLDocument)
+                If browser.Document.parentWindow.name = sFrame Then
+                    Return DirectCast(browser.Document, mshtml.HTMLDocument)
                 Else
-                    Dim document As Object = GetFrameDocumentByName(sFrame, doc2)
+                    Dim document As Object = GetFrameDocumentByName(sFrame, browser)
                     If document IsNot Nothing Then
                         Return DirectCast(document, mshtml.HTMLDocument)
                     End If
                 End If
 			Catch
 			End Try
-			ienul.RemoteNext(1, unk, nFetched)
+			ienum.RemoteNext(1, unk, nFetched)
 		End While
 		Return Nothing
 
