@@ -83,9 +83,7 @@ Public Class FormWBMain
         End Try
     End Sub
     Private Function GetGMTCVersion() As String
-        Dim sVers As String
-        sVers = FileVersionInfo.GetVersionInfo(Reflection.Assembly.GetExecutingAssembly.Location).ProductVersion
-        Return sVers
+        Return FileVersionInfo.GetVersionInfo(Reflection.Assembly.GetExecutingAssembly.Location).ProductVersion
     End Function
     Private Sub FormWBMain_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
@@ -308,7 +306,7 @@ Public Class FormWBMain
         Try
             NotifyIcon1.ShowBalloonTip(30000, "Norlezo LorreTix", "This is a test message", ToolTipIcon.Info)
         Catch ex As Exception
-            Logger.Write(LogType.Error, "" & ex.ToString)
+            Logger.Write(LogType.Error, ex.ToString)
         End Try
 
     End Sub
@@ -332,7 +330,7 @@ Public Class FormWBMain
             arguments(0) = 3
             Me.NorlezoBrowserControl1.Document.InvokeScript("ChangeMessageIcon", arguments)
         Catch ex As Exception
-            Logger.Write(LogType.Error, "" & ex.ToString)
+            Logger.Write(LogType.Error, ex.ToString)
         End Try
 
     End Sub
@@ -523,22 +521,21 @@ Public Class FormWBMain
     ''' Clicking the status indicator restores and foregrounds proc's main window.
     ''' </summary>
     Sub FocusOn(ByVal proc As Process)
-        Dim gblProc As Process = proc
-        Dim sender As New EventHandler(
+        Dim focusHandler As New EventHandler(
             Sub(s As Object, e As EventArgs)
-                Call ShowWindow(gblProc.MainWindowHandle, SHOW_WINDOW_RESTORE)
-                Call SetForegroundWindow(gblProc.MainWindowHandle)
+                Call ShowWindow(proc.MainWindowHandle, SHOW_WINDOW_RESTORE)
+                Call SetForegroundWindow(proc.MainWindowHandle)
             End Sub)
 
-        AddHandler UnityStatusIndicator.Click, sender
-        AddHandler UnityStatusIndicator.DoubleClick, sender
+        AddHandler UnityStatusIndicator.Click, focusHandler
+        AddHandler UnityStatusIndicator.DoubleClick, focusHandler
 
         ' Exited is raised only if EnableRaisingEvents is set on proc, and then on a worker
         ' thread unless proc has a SynchronizingObject. Without it the click handlers stay attached.
-        AddHandler gblProc.Exited,
+        AddHandler proc.Exited,
             Sub()
-                RemoveHandler UnityStatusIndicator.Click, sender
-                RemoveHandler UnityStatusIndicator.DoubleClick, sender
+                RemoveHandler UnityStatusIndicator.Click, focusHandler
+                RemoveHandler UnityStatusIndicator.DoubleClick, focusHandler
             End Sub
 
     End Sub
@@ -647,7 +644,7 @@ Public Class FormWBMain
             Dim wmiMOSearcher As New System.Management.ManagementObjectSearcher(wmiSelectQuery)
             For Each o As System.Management.ManagementObject In wmiMOSearcher.Get()
                 If o("ParentProcessId") = intCurrentProcess Then
-                    Dim proc As Process = System.Diagnostics.Process.GetProcessById(CInt(o("ProcessId").ToString()))
+                    Dim proc As Process = System.Diagnostics.Process.GetProcessById(CInt(o("ProcessId")))
                     proc.Kill()
                 End If
             Next
@@ -663,7 +660,7 @@ Public Class FormWBMain
             Dim wmiMOSearcher As New System.Management.ManagementObjectSearcher(wmiSelectQuery)
             For Each o As System.Management.ManagementObject In wmiMOSearcher.Get()
                 If o("ParentProcessId") = intCurrentProcess Then
-                    Dim proc As Process = System.Diagnostics.Process.GetProcessById(CInt(o("ProcessId").ToString()))
+                    Dim proc As Process = System.Diagnostics.Process.GetProcessById(CInt(o("ProcessId")))
                     proc.Kill()
                 End If
             Next
