@@ -37,7 +37,7 @@ Public Class FormWBModeless
 
                     ' The directory is the assembly path with "\SOLTEVIA.exe" removed, and
                     ' chrome.exe is expected in its browser subfolder.
-                    Dim sLaunchDir As Object = System.Reflection.Assembly.GetExecutingAssembly().Location.Replace("\SOLTEVIA.exe", "")
+                    Dim sLaunchDir As String = System.Reflection.Assembly.GetExecutingAssembly().Location.Replace("\SOLTEVIA.exe", "")
 
                     Dim pr As Process = Process.Start(IO.Path.Combine(sLaunchDir, "browser\chrome.exe"), "--app=" & sNavUrl)
                     ' Exited is only raised when this is enabled, and that handler restores the
@@ -62,8 +62,8 @@ Public Class FormWBModeless
                     Me.Close()
                 Else
                     'look for existing window and activate it
-                    If If(u.Segments.Length > 1 AndAlso (u.Segments(1).ToLower = "primepractice/" Or u.Segments(1).ToLower = "primehelp/"), 1, 0) Or _
-                        If(u.Segments.Length = 1 And u.ToString.Contains("mobile.clinichub.example"), 1, 0) Then
+                    If (u.Segments.Length > 1 AndAlso (u.Segments(1).ToLower = "primepractice/" Or u.Segments(1).ToLower = "primehelp/")) Or _
+                        (u.Segments.Length = 1 And u.ToString.Contains("mobile.clinichub.example")) Then
                         Dim frmToCheck As FormWBModeless = MainForm.GetFormByTarget(sTargetName)
                         If frmToCheck Is Nothing Then
                             Me.Show()
@@ -119,7 +119,7 @@ Public Class FormWBModeless
         End Try
     End Sub
 
-    Private Sub Form2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FormWBModeless_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             ' A user close is held until the browser control agrees to quit, and only then is the
             ' target unregistered.
