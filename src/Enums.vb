@@ -1,9 +1,3 @@
-Imports Norlezo.LorreTix.Client.GatewayApplication.VbCustomWebBrowser
-Imports Microsoft.Win32.SafeHandles
-Imports System.Runtime.Serialization.Formatters.Binary
-Imports mshtml
-Imports Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods
-Imports Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.NativeMethods
 ''' <summary>
 ''' Each value is one bit, so flags combine with Or. Interfaces in UnsafeNativeMethods use their own
 ''' like-named enum, not this one.

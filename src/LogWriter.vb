@@ -1,11 +1,3 @@
-Imports Norlezo.LorreTix.Client.GatewayApplication.VbCustomWebBrowser
-Imports System.Runtime.InteropServices
-Imports Microsoft.Win32.SafeHandles
-Imports System.Runtime.Serialization.Formatters.Binary
-Imports mshtml
-Imports Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.UnsafeNativeMethods
-Imports Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.NativeMethods
-Imports System.ComponentModel
 ''' <summary>
 ''' Appends each line, with its time and LogType, to the day's log c:\LanviRen\MM-dd-yyyy.log (the file the
 ''' Errors dialog reads) and hands it to the log window. Timer and thread-pool threads call it too, so the

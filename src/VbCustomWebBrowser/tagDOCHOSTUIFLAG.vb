@@ -1,6 +1,3 @@
-Imports Norlezo.LorreTix.Client.GatewayApplication.VbCustomWebBrowser
-Imports Microsoft.Win32.SafeHandles
-Imports System.Runtime.Serialization.Formatters.Binary
 Namespace VbCustomWebBrowser
     ''' <summary>
     ''' Each member is a single bit, so combine them with Or. For example, DIALOG Or NO3DBORDER =

@@ -1,6 +1,3 @@
-Imports Norlezo.LorreTix.Client.GatewayApplication.VbCustomWebBrowser
-Imports Microsoft.Win32.SafeHandles
-Imports System.Runtime.Serialization.Formatters.Binary
 Namespace ExtendedWebBrowser2.NativeMethods
     ''' <summary>
     ''' These are bit flags, so test them with And. For example, SUPPORTED Or ENABLED gives 3.

@@ -1,9 +1,5 @@
-Imports Norlezo.LorreTix.Client.GatewayApplication.VbCustomWebBrowser
 Imports Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.NativeMethods
 Imports System.Runtime.InteropServices
-Imports Microsoft.Win32.SafeHandles
-Imports System.Runtime.Serialization.Formatters.Binary
-Imports System.IO
 Namespace ExtendedWebBrowser2.UnsafeNativeMethods
     ''' <summary>
     ''' Without an InterfaceType attribute the interface defaults to dual and is called through its

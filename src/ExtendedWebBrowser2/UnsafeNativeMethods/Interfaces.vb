@@ -1,7 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Runtime.CompilerServices
 Imports mshtml
-Imports Norlezo.LorreTix.Client.GatewayApplication.ExtendedWebBrowser2.NativeMethods
 Namespace ExtendedWebBrowser2.UnsafeNativeMethods
 
     ''' <summary>
