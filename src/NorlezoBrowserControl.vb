@@ -549,15 +549,15 @@ Public Class NorlezoBrowserControl
                     Logger.Write(LogType.Informational, "BC: HT Count: " & m_htCurrentFrameNavs.Count.ToString)
                     If m_htCurrentFrameNavs.Count = 1 Then
                         'show timer if nav change count
-                        m_timeout.Change(BlockTimeout, -1)
+                        m_timeout.Change(BlockTimeout, Threading.Timeout.Infinite)
                         CanAcceptKeyboardInput = False
                         RaiseEvent InputShieldStatusChanged(True)
                     ElseIf m_htCurrentFrameNavs.Count = 0 Then
-                        m_timeout.Change(-1, -1)
+                        m_timeout.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
                         CanAcceptKeyboardInput = True
                         RaiseEvent InputShieldStatusChanged(False)
                     Else
-                        m_timeout.Change(BlockTimeout, -1)
+                        m_timeout.Change(BlockTimeout, Threading.Timeout.Infinite)
                     End If
                 End If
             End SyncLock
