@@ -1,4 +1,3 @@
-Imports Norlezo.LorreTix.Client.GatewayApplication.EnumLorreTixUrl
 Imports System.Threading
 Imports Norlezo.LorreTix.Client.GatewayApplication.ClientMessaging
 Imports System.IO
